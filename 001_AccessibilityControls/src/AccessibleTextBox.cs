@@ -1,0 +1,110 @@
+using System.Web;
+using System.Web.UI.WebControls;
+using System.Web.UI;
+using System.ComponentModel;
+
+namespace AccessibilityControls {
+  [Designer("AccessibilityControls.Design.AccessibleTextBoxDesigner")] public class AccessibleTextBox : TextBox, IAccessibleWebControl {
+    private Style _labelStyle;
+    public AccessibleTextBox() {
+    }
+
+    public LabelPosition LabelPosition {
+      get {
+          object obj1 = this.ViewState["TextBoxLabelPosition"];
+          if (obj1 == null) {
+              return AccessibilityControls.LabelPosition.Left;
+          } else {
+              return ((LabelPosition) obj1);
+          }
+      }
+      set {
+          this.ViewState["TextBoxLabelPosition"] = value;
+      }
+  }
+
+    public Style LabelStyle {
+      get {
+          if (this._labelStyle == null) {
+              this._labelStyle = new Style();
+              if (this.IsTrackingViewState) {
+                  ((IStateManager) this._labelStyle).TrackViewState();
+              }
+          }
+          return this._labelStyle;
+      }
+  }
+
+    public string LabelText {
+      get {
+          object obj1 = this.ViewState["TextBoxLabelText"];
+          if (obj1 == null) {
+              return "TextBox Label";
+          } else {
+              return ((string) obj1);
+          }
+      }
+      set {
+          this.ViewState["TextBoxLabelText"] = value;
+      }
+  }
+
+    
+
+    protected override void Render(HtmlTextWriter writer) {
+      if ((this.LabelPosition != AccessibilityControls.LabelPosition.None)) {
+          writer.AddAttribute(HtmlTextWriterAttribute.For, this.ClientID);
+          if ((this._labelStyle != null)) {
+              this._labelStyle.AddAttributesToRender(writer);
+          }
+          writer.RenderBeginTag(HtmlTextWriterTag.Label);
+          writer.Write(HttpUtility.HtmlEncode(this.LabelText));
+          writer.RenderEndTag();
+          if ((this.LabelPosition == AccessibilityControls.LabelPosition.Left)) {
+              writer.Write(" ");
+          } else {
+              if ((this.LabelPosition == AccessibilityControls.LabelPosition.Above)) {
+                  writer.Write("<br />");
+              }
+          }
+      }
+      base.Render(writer);
+  }
+
+    protected override object SaveViewState() {
+      object[] objects1 = new object[2];
+      objects1[0] = base.SaveViewState();
+      if ((this._labelStyle != null)) {
+          objects1[1] = ((IStateManager)this._labelStyle).SaveViewState();
+      }
+      if (objects1[0] == null & objects1[1] == null) {
+          return null;
+      } else {
+          return objects1;
+      }
+  }
+
+
+    protected override void LoadViewState(object savedState) {
+      if ((savedState != null)) {
+          object[] objects1 = new object[2];
+          objects1 = ((object[]) savedState);
+          base.LoadViewState(objects1[0]);
+          if (objects1[1] != null) {
+              ((IStateManager)this.LabelStyle).LoadViewState(objects1[1]);
+          }
+      }
+  }
+
+    protected override void TrackViewState() {
+      if ((this._labelStyle != null)) {
+          ((IStateManager)this._labelStyle).TrackViewState();
+      }
+      base.TrackViewState();
+  }
+
+  }
+
+
+
+}
