@@ -48,7 +48,7 @@ Public Class DGTest
         End If
         Dim sql As String = "SELECT * FROM Products WHERE CategoryID = 1 ORDER BY " & orderBy
         Dim conn As New OleDbConnection
-        conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\Inetpub\wwwroot\Northwind.mdb"
+        conn.ConnectionString = ConfigurationManager.AppSettings("NorthwindConnectionString")
         Dim cmd As New OleDbCommand(sql, conn)
         Dim da As New OleDbDataAdapter(cmd)
         Dim ds As New DataSet

@@ -47,7 +47,7 @@ Public Class _Default
         End If
         Dim sql As String = "SELECT * FROM Products WHERE CategoryID = 1 ORDER BY " & orderBy
         Dim conn As New OleDbConnection
-        conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=c:\inetpub\wwwroot\Northwind.mdb"
+        conn.ConnectionString = ConfigurationManager.AppSettings("NorthwindConnectionString")
         Dim cmd As New OleDbCommand(sql, conn)
         Dim da As New OleDbDataAdapter(cmd)
         Dim ds As New DataSet
