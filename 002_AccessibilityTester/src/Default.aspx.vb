@@ -52,8 +52,11 @@ Public Class _Default
         Dim da As New OleDbDataAdapter(cmd)
         Dim ds As New DataSet
         conn.Open()
-        da.Fill(ds)
-        conn.Close()
+        Try
+            da.Fill(ds)
+        Finally
+            conn.Close()
+        End Try
         DataGrid1.DataSource = ds
         DataGrid1.DataBind()
     End Sub
