@@ -11,11 +11,11 @@ namespace AccessibilityControls {
 
     public LabelPosition LabelPosition {
       get {
-          object obj1 = this.ViewState["DropDownListBoxLabelPosition"];
-          if (obj1 == null) {
+          object position = this.ViewState["DropDownListBoxLabelPosition"];
+          if (position == null) {
               return AccessibilityControls.LabelPosition.Left;
           } else {
-              return ((LabelPosition) obj1);
+              return (LabelPosition) position;
           }
       }
       set {
@@ -37,11 +37,11 @@ namespace AccessibilityControls {
 
     public string LabelText {
       get {
-          object obj1 = this.ViewState["DropDownListBoxLabelText"];
-          if (obj1 == null) {
+          object text = this.ViewState["DropDownListBoxLabelText"];
+          if (text == null) {
               return "DropDownList Label";
           } else {
-              return ((string) obj1);
+              return (string) text;
           }
       }
       set {
@@ -50,18 +50,18 @@ namespace AccessibilityControls {
   }
 
     protected override void Render(HtmlTextWriter writer) {
-      if ((this.LabelPosition != AccessibilityControls.LabelPosition.None)) {
+      if (this.LabelPosition != AccessibilityControls.LabelPosition.None) {
           writer.AddAttribute(HtmlTextWriterAttribute.For, this.ClientID);
-          if ((this._labelStyle != null)) {
+          if (this._labelStyle != null) {
               this._labelStyle.AddAttributesToRender(writer);
           }
           writer.RenderBeginTag(HtmlTextWriterTag.Label);
           writer.Write(HttpUtility.HtmlEncode(this.LabelText));
           writer.RenderEndTag();
-          if ((this.LabelPosition == AccessibilityControls.LabelPosition.Left)) {
+          if (this.LabelPosition == AccessibilityControls.LabelPosition.Left) {
               writer.Write(" ");
           } else {
-              if ((this.LabelPosition == AccessibilityControls.LabelPosition.Above)) {
+              if (this.LabelPosition == AccessibilityControls.LabelPosition.Above) {
                   writer.Write("<br />");
               }
           }
@@ -70,32 +70,31 @@ namespace AccessibilityControls {
   }
 
     protected override object SaveViewState() {
-      object[] objects1 = new object[2];
-      objects1[0] = base.SaveViewState();
-      if ((this._labelStyle != null)) {
-          objects1[1] = ((IStateManager)this._labelStyle).SaveViewState();
+      object[] state = new object[2];
+      state[0] = base.SaveViewState();
+      if (this._labelStyle != null) {
+          state[1] = ((IStateManager)this._labelStyle).SaveViewState();
       }
-      if (objects1[0] == null & objects1[1] == null) {
+      if (state[0] == null && state[1] == null) {
           return null;
       } else {
-          return objects1;
+          return state;
       }
   }
 
 
     protected override void LoadViewState(object savedState) {
-      if ((savedState != null)) {
-          object[] objects1 = new object[2];
-          objects1 = ((object[]) savedState);
-          base.LoadViewState(objects1[0]);
-          if (objects1[1] != null) {
-              ((IStateManager)this.LabelStyle).LoadViewState(objects1[1]);
+      if (savedState != null) {
+          object[] state = (object[]) savedState;
+          base.LoadViewState(state[0]);
+          if (state[1] != null) {
+              ((IStateManager)this.LabelStyle).LoadViewState(state[1]);
           }
       }
   }
 
     protected override void TrackViewState() {
-      if ((this._labelStyle != null)) {
+      if (this._labelStyle != null) {
           ((IStateManager)this._labelStyle).TrackViewState();
       }
       base.TrackViewState();
