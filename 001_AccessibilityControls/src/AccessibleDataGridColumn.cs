@@ -42,12 +42,12 @@ namespace AccessibilityControls
                         else
                         {
                             // create button with text
-                            Button o2Sort = new Button();
-                            o2Sort.Text = HeaderText;
-                            o2Sort.CommandName = "Sort";
-                            o2Sort.CommandArgument = SortExpression;
-                            o2Sort.CausesValidation = false;
-                            cell.Controls.Add(o2Sort);
+                            Button sortButton = new Button();
+                            sortButton.Text = HeaderText;
+                            sortButton.CommandName = "Sort";
+                            sortButton.CommandArgument = SortExpression;
+                            sortButton.CausesValidation = false;
+                            cell.Controls.Add(sortButton);
                         }
 
                     } else {
